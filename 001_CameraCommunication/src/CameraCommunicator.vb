@@ -121,6 +121,10 @@ Partial Public Class CameraCommunicator
         Loop
     End Function
 
+    Protected Overridable Function VersionSpacing() As Integer
+        Return 0
+    End Function
+
     Overridable Function GetInstName() As String
         Return ""
     End Function

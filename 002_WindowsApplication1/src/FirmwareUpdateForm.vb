@@ -162,6 +162,55 @@ Partial Public Class FirmwareUpdateForm
         Return True
     End Function
 
+    Private Sub cmdGetCurrentFirmwareVersion_Click(sender As Object, e As EventArgs) Handles cmdGetCurrentFirmwareVersion.Click
+        Dim comPt As SerialPort = Nothing
+        Try
+            comPt = OpenCameraPort()
+            Dim camera As CameraCommunicator = CameraCommunicator.Factory(comPt)
+            MsgBox(camera.GetVersion())
+            camera.Close()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            If comPt IsNot Nothing Then comPt.Close()
+        End Try
+    End Sub
+
+    Private Sub cmdUpdateFirmware_Click(sender As Object, e As EventArgs) Handles cmdUpdateFirmware.Click
+        Dim comPt As SerialPort = Nothing
+        Try
+            comPt = OpenCameraPort()
+            Dim camera As CameraCommunicator = CameraCommunicator.Factory(comPt)
+            Dim firmwarePath As String = "Firmware/" & camera.GetInstName() & ".bin"
+            If Not CheckFirmwarePath(firmwarePath) Then
+                camera.Close()
+                Return
+            End If
+            Dim drive As String = MountingToDrive(comPt)
+            If drive Is Nothing Then
+                MsgBox("The camera did not appear as a drive.")
+                CloseConnection(comPt)
+                Return
+            End If
+            File.Copy(firmwarePath, Path.Combine(drive, Path.GetFileName(firmwarePath)), True)
+            UpdateStartDateTime = Now
+            UpdateStarted = camera.UpdateFirmware(drive, firmwarePath)
+            fileLogger.WriteLine(UpdateStartDateTime & " " & comPt.PortName & " " & camera.GetInstName() & " " & firmwarePath)
+            fileLogger.Flush()
+            MsgBox(UpdateWarning)
+            CloseConnection(comPt)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            If comPt IsNot Nothing Then comPt.Close()
+        End Try
+    End Sub
+
+    Private Function OpenCameraPort() As SerialPort
+        Dim comPt As New SerialPort(ComPortSelectorForm.ComboBox1.Text, 115200)
+        comPt.ReadTimeout = 3000
+        comPt.Open()
+        Return comPt
+    End Function
+
     Private Sub PictureBox2_Click(sender As Object, e As EventArgs) Handles PictureBox2.Click
         ComPortSelectorForm.Show()
     End Sub
