@@ -26,6 +26,11 @@ Public Class FormTests
         End Get
     End Property
 
+    ' Raises a control's event as a user's click or mouse would.
+    Private Shared Sub Raise(target As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
     Private Sub Choose(port As String)
         Selector.SelectedIndex = Selector.Items.Add(port)
     End Sub
@@ -40,8 +45,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub The_selector_keeps_its_choice_after_it_is_closed()
-        Dim onClick = GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        onClick.Invoke(form.PictureBox2, {EventArgs.Empty})
+        Raise(form.PictureBox2, "OnClick", EventArgs.Empty)
         Dim selectorForm = WindowsApplication1.My.MyProject.Forms.ComPortSelectorForm
         Assert.True(selectorForm.Visible)
         Choose("/dev/camera")
@@ -94,6 +98,7 @@ Public Class FormTests
     Public Sub Minimize_minimizes_the_window()
         form.cmdMinimize.PerformClick()
         For wait = 1 To 20
+            If form.WindowState = FormWindowState.Minimized Then Exit For
             Application.DoEvents()
             Threading.Thread.Sleep(100)
         Next
@@ -103,11 +108,11 @@ Public Class FormTests
     <Fact>
     Public Sub Dragging_the_header_moves_the_window()
         Dim start = form.Location
-        Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.picToolHeader, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
-        raise("OnMouseDown")
+        Dim mouse As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        Raise(form.picToolHeader, "OnMouseDown", mouse)
         Cursor.Position = Cursor.Position + New Size(30, 20)
-        raise("OnMouseMove")
-        raise("OnMouseUp")
+        Raise(form.picToolHeader, "OnMouseMove", mouse)
+        Raise(form.picToolHeader, "OnMouseUp", mouse)
         Assert.Equal(start + New Size(30, 20), form.Location)
     End Sub
 

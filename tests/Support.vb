@@ -64,9 +64,7 @@ Public Module MessageBoxes
                 While Volatile.Read(running)
                     Try
                         For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso answered.Add(f)).ToList()
-                            SyncLock texts
-                                texts.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
-                            End SyncLock
+                            texts.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
                             box.BeginInvoke(Sub() box.DialogResult = answer)
                         Next
                     Catch ex As InvalidOperationException
