@@ -10,10 +10,16 @@ Namespace Global.System.Management
         Public Function [Get]() As ManagementObjectCollection
             Return New ManagementObjectCollection()
         End Function
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
     Public Class ManagementObjectCollection
         Inherits Collections.Generic.List(Of ManagementObject)
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
     Public Class ManagementObject

@@ -30,6 +30,9 @@ Public Class LibraryTests
         Using standIn As New CameraStandIn("LE4", "v11.02.56")
             Assert.Equal("v11.02.56" & vbCr, Connect(standIn).GetVersion())
         End Using
+        Using standIn As New CameraStandIn("LE4", "v11.02.56", "vervu=LE4|LE4|LE4|LE4")
+            Assert.Throws(Of ArgumentException)(Function() Connect(standIn).GetVersion())
+        End Using
     End Sub
 
     <Fact>

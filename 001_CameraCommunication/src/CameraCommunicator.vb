@@ -111,14 +111,15 @@ Partial Public Class CameraCommunicator
         Thread.Sleep(2000)
         Dim i As Integer
 
-        ' Reads until the "VerVu1" marker appears, then returns the line after it.
+        ' Reads up to four lines for the "VerVu1" marker, then returns the line after it.
         Do
             tempResult = cmpPt.ReadLine()
             If tempResult.Trim() = "VerVu1" Then
                 Return CleanUpVersionNumber(cmpPt.ReadLine())
             End If
             i += 1
-        Loop
+        Loop Until i = 4
+        Throw New ArgumentException("Unable to read the Firmware Version. Check The Camera is On and the COM Port is correct.")
     End Function
 
     Protected Overridable Function VersionSpacing() As Integer

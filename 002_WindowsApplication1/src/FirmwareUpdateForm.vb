@@ -68,6 +68,8 @@ Partial Public Class FirmwareUpdateForm
                 End If
             End If
         Next
+        moCollection.Dispose()
+        moSearcher.Dispose()
 
         ' With no matching port, or no FTDI device found (comNum3 is ""), the first port stays
         ' selected. An empty list leaves nothing selected.
