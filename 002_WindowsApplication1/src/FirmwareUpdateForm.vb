@@ -199,7 +199,7 @@ Partial Public Class FirmwareUpdateForm
             fileLogger.WriteLine(UpdateStartDateTime & " " & comPt.PortName & " " & camera.GetInstName() & " " & firmwarePath)
             fileLogger.Flush()
             MsgBox(UpdateWarning)
-            CloseConnection(comPt)
+            camera.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
             If comPt IsNot Nothing Then comPt.Close()
