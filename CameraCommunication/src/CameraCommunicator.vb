@@ -2,27 +2,27 @@ Imports System.IO.Ports
 Imports System.Threading
 
 Partial Public Class CameraCommunicator
-    Protected cmpPt As SerialPort
+    Protected comPt As SerialPort
     Protected DriveLetter As String
 
 
-    Public Sub New(ByRef cmpPt As SerialPort)
-        Me.cmpPt = cmpPt
+    Public Sub New(ByRef comPt As SerialPort)
+        Me.comPt = comPt
     End Sub
 
     Public Overridable Function UpdateFirmware(ByVal drive As String, ByVal installPath As String) As Boolean
         ' Always reports True without reading any reply. The sleeps give the camera time to take
         ' the reboot command and restart.
         Thread.Sleep(1000)
-        cmpPt.Write("reboot" & vbCr)
+        comPt.Write("reboot" & vbCr)
         Thread.Sleep(7000)
         Return True
     End Function
 
     Public Overridable Function Login() As Boolean
         ' Clears both buffers so leftover output is not read as the reply to the next command.
-        cmpPt.DiscardOutBuffer()
-        cmpPt.DiscardInBuffer()
+        comPt.DiscardOutBuffer()
+        comPt.DiscardInBuffer()
         Return True
     End Function
 
@@ -41,13 +41,13 @@ Partial Public Class CameraCommunicator
     ''' </summary>
     Public Shared Function Factory(ByRef ComPT As SerialPort) As CameraCommunicator
         Dim j As Integer = 0
-        Dim Serial As String = ""
+        Dim model As String = ""
 
         ComPT.WriteLine("cmd 1720" & vbCr)
         Thread.Sleep(1000)
         Do While j <> 4
-            Serial = ComPT.ReadLine.Trim
-            Select Case Serial
+            model = ComPT.ReadLine.Trim
+            Select Case model
                 Case "LE5"
                     Return New LE5CameraCommunicator(ComPT)
                 Case "LE5Lite"
@@ -57,7 +57,7 @@ Partial Public Class CameraCommunicator
                 Case "LE4"
                     Return New LE4CameraCommunicator(ComPT)
                 Case Else
-                    If Strings.Left(Serial, 3) = "DBG" Then
+                    If Strings.Left(model, 3) = "DBG" Then
                         Return New Gen1CameraCommunication(ComPT)
                     End If
             End Select
@@ -67,16 +67,15 @@ Partial Public Class CameraCommunicator
     End Function
 
     Function ParseSerialNumber(ByVal cameraOutput As String) As String
-        Dim SerialNumber As String = ""
         If cameraOutput = "" Then Return String.Empty
         ' Only characters 97 to 146 of the reply are used; a reply shorter than 107 characters
         ' throws below.
         Dim LocateSerial As String = Strings.Mid(cameraOutput, 97, 50)
-        Dim sLength As String = ""
+        Dim serialLength As Integer
         If Strings.Len(LocateSerial) < 11 Then Throw New ArgumentException("Unable to locate Serial Number. Check The Camera is On and the COM Port is correct.")
         ' The last VersionSpacing() characters are dropped before decoding.
-        sLength = Strings.Len(LocateSerial) - VersionSpacing()
-        Dim serial As String = Strings.Left(LocateSerial, sLength)
+        serialLength = Strings.Len(LocateSerial) - VersionSpacing()
+        Dim serial As String = Strings.Left(LocateSerial, serialLength)
         ''Digits are received mirrored
         Dim output As String
         ' Reversing, decoding and reversing again turns each pair into one character. For example,
@@ -93,9 +92,8 @@ Partial Public Class CameraCommunicator
             parsedValue = Strings.Mid(output, i, 2)
             finalOutput = (finalOutput & Strings.Chr(Val("&h" & parsedValue)))
         Next
-        Dim finalSerial As String = finalOutput
         ''Flips numbers back
-        Dim editOutput() As Char = finalSerial
+        Dim editOutput() As Char = finalOutput
         Array.Reverse(editOutput)
         Return New String(editOutput)
     End Function
@@ -106,16 +104,16 @@ Partial Public Class CameraCommunicator
 
     Overridable Function GetVersion(ByVal count As Integer) As String
         Dim tempResult As String
-        cmpPt.DiscardOutBuffer()
-        cmpPt.WriteLine("vervu" & vbCr)
+        comPt.DiscardOutBuffer()
+        comPt.WriteLine("vervu" & vbCr)
         Thread.Sleep(2000)
         Dim i As Integer
 
         ' Reads up to four lines for the "VerVu1" marker, then returns the line after it.
         Do
-            tempResult = cmpPt.ReadLine()
+            tempResult = comPt.ReadLine()
             If tempResult.Trim() = "VerVu1" Then
-                Return CleanUpVersionNumber(cmpPt.ReadLine())
+                Return CleanUpVersionNumber(comPt.ReadLine())
             End If
             i += 1
         Loop Until i = 4
@@ -131,7 +129,7 @@ Partial Public Class CameraCommunicator
     End Function
 
     Overridable Function Close() As Boolean
-        cmpPt.Close()
+        comPt.Close()
         Return True
     End Function
 
@@ -141,10 +139,10 @@ Partial Public Class CameraCommunicator
 
     Overridable Sub SetSDResolution()
         Login()
-        cmpPt.WriteLine("cmd 5210 WVGA" & vbCr)
+        comPt.WriteLine("cmd 5210 WVGA" & vbCr)
         Threading.Thread.Sleep(300)
         Dim i As Integer
-        Dim tempResults As String = cmpPt.ReadLine()
+        Dim tempResults As String = comPt.ReadLine()
         ' The first two lines read are skipped and only the third is checked. If the third matches
         ' nothing, a fourth is read and the camera type is reported as unknown.
         Do
@@ -169,17 +167,17 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
 
     End Sub
 
     Overridable Sub SetResolution720()
         Login()
-        cmpPt.WriteLine("cmd 5210 HD" & vbCr)
+        comPt.WriteLine("cmd 5210 HD" & vbCr)
         Threading.Thread.Sleep(300)
         Dim i As Integer
-        Dim tempResults As String = cmpPt.ReadLine()
+        Dim tempResults As String = comPt.ReadLine()
         Do
             If i = 2 Then
                 If Strings.Left(tempResults, 5) = "Image" Then
@@ -201,7 +199,7 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
     End Sub
 
@@ -231,10 +229,10 @@ Partial Public Class CameraCommunicator
 
     Overridable Sub SetMuteOn()
         Login()
-        cmpPt.WriteLine("cmd 4220 1" & vbCr)
+        comPt.WriteLine("cmd 4220 1" & vbCr)
         System.Threading.Thread.Sleep(1000)
         Dim i As Integer
-        Dim tempResults As String = cmpPt.ReadLine()
+        Dim tempResults As String = comPt.ReadLine()
         ' An empty line ends the loop without any message. A "MON" reply is checked on the third
         ' line, and the "---" or success reply on the fourth.
         Do Until tempResults = ""
@@ -257,15 +255,15 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
     End Sub
 
     Overridable Sub SetMuteOff()
         Login()
-        cmpPt.WriteLine("cmd 4220 0" & vbCr)
+        comPt.WriteLine("cmd 4220 0" & vbCr)
         Dim i As Integer
-        Dim tempResults As String = cmpPt.ReadLine()
+        Dim tempResults As String = comPt.ReadLine()
         Do Until tempResults = ""
             If i = 2 And Strings.Left(tempResults, 3) = "MON" Then
                 MsgBox("Mute command is only available on the LE3 and LE4/LE4mini camera.")
@@ -286,21 +284,21 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
     End Sub
 
     Overridable Function GetDateTime() As String
         Login()
-        cmpPt.WriteLine("cmd 3210" & vbCr)
+        comPt.WriteLine("cmd 3210" & vbCr)
         ' The query is sent twice, with input discarded in between, so the line count below only
         ' covers the reply to the second send.
         Threading.Thread.Sleep(300)
-        cmpPt.DiscardInBuffer()
-        cmpPt.WriteLine("cmd 3210" & vbCr)
+        comPt.DiscardInBuffer()
+        comPt.WriteLine("cmd 3210" & vbCr)
         Dim i As Integer
         Dim tempResults As String
-        tempResults = cmpPt.ReadLine()
+        tempResults = comPt.ReadLine()
         Do Until tempResults = ""
             ' A line starting with "20" is taken as the date/time reply, but only if it is the
             ' fourth, fifth or sixth line read.
@@ -323,23 +321,23 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
         ' Every failure path returns an empty string.
         Return String.Empty
     End Function
 
-    Overridable Sub SetGMTOffSet(ByVal SDT4 As String, ByVal Goff As String)
+    Overridable Sub SetGMTOffSet(ByVal dateTimeText As String, ByVal gmtOffset As String)
         Login()
-        cmpPt.WriteLine("cmd 3220 " & SDT4 & vbCr)
+        comPt.WriteLine("cmd 3220 " & dateTimeText & vbCr)
         System.Threading.Thread.Sleep(300)
         ' Discarding the reply to the first command keeps the line positions below relative to the
         ' second command.
-        cmpPt.DiscardInBuffer()
-        cmpPt.WriteLine("cmd 3230 " & Goff & vbCr)
+        comPt.DiscardInBuffer()
+        comPt.WriteLine("cmd 3230 " & gmtOffset & vbCr)
         System.Threading.Thread.Sleep(300)
         Dim i As Integer
-        Dim tempResults As String = cmpPt.ReadLine()
+        Dim tempResults As String = comPt.ReadLine()
         Do Until tempResults = ""
             If i = 2 And tempResults = "CMD_SetGMTArea" & vbCr Then
                 MsgBox("GMT Offset and Time Adjusted Successfully.")
@@ -357,12 +355,12 @@ Partial Public Class CameraCommunicator
                 Exit Do
             End If
             i += 1
-            tempResults = cmpPt.ReadLine
+            tempResults = comPt.ReadLine
         Loop
     End Sub
 
-    Private Function CleanUpVersionNumber(ByVal p1 As String) As String
+    Private Function CleanUpVersionNumber(ByVal versionLine As String) As String
         ' Removes the prefix and every ")" in the line, not only the closing one.
-        Return p1.Replace("DALLEREX Firmware Version is (", "").Replace(")", "")
+        Return versionLine.Replace("DALLEREX Firmware Version is (", "").Replace(")", "")
     End Function
 End Class

@@ -3,8 +3,8 @@ Imports System.IO.Ports
 Public Class LE4CameraCommunicator
     Inherits CameraCommunicator
 
-    Public Sub New(ByRef cmpPt As SerialPort)
-        MyBase.New(cmpPt)
+    Public Sub New(ByRef comPt As SerialPort)
+        MyBase.New(comPt)
     End Sub
 
     Overrides Function GetInstName() As String
