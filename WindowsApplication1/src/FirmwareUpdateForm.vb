@@ -31,11 +31,11 @@ Partial Public Class FirmwareUpdateForm
         Dim Firmwares As XDocument
 
         Dim sPortName As String
-        Dim pnpDeviceId As String
+        Dim nameEnd As String
         Dim comNum As String
-        Dim comNum2 As String
-        Dim comNum3 As String
-        Dim curComPort As String
+        Dim lastTwo As String
+        Dim ftdiPort As String
+        Dim deviceId As String
 
         Dim userPrincipal As WindowsPrincipal = New WindowsPrincipal(currentUser)
         verified = userPrincipal.IsInRole(WindowsBuiltInRole.Administrator)
@@ -45,37 +45,37 @@ Partial Public Class FirmwareUpdateForm
             ComPortSelectorForm.ComboBox1.Items.Add(sPortName)
         Next
 
-        pnpDeviceId = ""
+        nameEnd = ""
         comNum = ""
-        comNum2 = ""
-        comNum3 = ""
+        lastTwo = ""
+        ftdiPort = ""
 
         Dim moSearcher As New ManagementObjectSearcher("Select * from Win32_PNPEntity")
 
         Dim moCollection As ManagementObjectCollection = moSearcher.Get
         Dim mo As ManagementObject
         For Each mo In moCollection
-            curComPort = mo("DeviceID")
+            deviceId = mo("DeviceID")
             'Check the Active Windows Com Port
-            If Microsoft.VisualBasic.Left(curComPort, 25) = "FTDIBUS\VID_0403+PID_6001" Then
-                pnpDeviceId = Microsoft.VisualBasic.Right(mo("Name"), 6)
-                comNum = Microsoft.VisualBasic.Left(pnpDeviceId, 5)
-                comNum2 = Microsoft.VisualBasic.Right(comNum, 2)
-                If IsNumeric(comNum2) = True Then
-                    comNum3 = comNum
+            If Microsoft.VisualBasic.Left(deviceId, 25) = "FTDIBUS\VID_0403+PID_6001" Then
+                nameEnd = Microsoft.VisualBasic.Right(mo("Name"), 6)
+                comNum = Microsoft.VisualBasic.Left(nameEnd, 5)
+                lastTwo = Microsoft.VisualBasic.Right(comNum, 2)
+                If IsNumeric(lastTwo) = True Then
+                    ftdiPort = comNum
                 Else
-                    comNum3 = Microsoft.VisualBasic.Right(comNum, 4)
+                    ftdiPort = Microsoft.VisualBasic.Right(comNum, 4)
                 End If
             End If
         Next
         moCollection.Dispose()
         moSearcher.Dispose()
 
-        ' With no matching port, or no FTDI device found (comNum3 is ""), the first port stays
+        ' With no matching port, or no FTDI device found (ftdiPort is ""), the first port stays
         ' selected. An empty list leaves nothing selected.
         For i = 0 To ComPortSelectorForm.ComboBox1.Items.Count - 1
             'Select Item that Matches Reg String
-            If ComPortSelectorForm.ComboBox1.Items.Item(i) = comNum3 Then
+            If ComPortSelectorForm.ComboBox1.Items.Item(i) = ftdiPort Then
                 ComPortSelectorForm.ComboBox1.SelectedIndex = i
                 Exit For
             Else
@@ -98,7 +98,7 @@ Partial Public Class FirmwareUpdateForm
         For i = 0 To numberOfFirmware
             'Keep Adding the CameraTypes and Versions
             currentFirmwareNode = Firmwares.Element("Firmwares").Descendants()(i)
-            lblSupportedVersions.Text += "* " + currentFirmwareNode.Attribute("CameraType").Value.ToString + " Version: " + currentFirmwareNode.Value.ToString + vbNewLine
+            lblSupportedVersions.Text += "* " + currentFirmwareNode.Attribute("CameraType").Value + " Version: " + currentFirmwareNode.Value + vbNewLine
         Next
 
         fileLogger = System.IO.File.AppendText("log.txt")
